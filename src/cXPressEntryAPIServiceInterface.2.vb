@@ -43,12 +43,12 @@ Partial Public Class cXPressEntryAPIServiceInterface
                 ' UnsubscribeClient is itself a call over the channel, so it has to come before
                 ' Close: WCF rejects calls on a closed channel. It is attempted only while the
                 ' channel is Opened, and skipped when this client never subscribed.
-                If m_bSubscribed AndAlso _XPressEntryAPIClient IsNot Nothing AndAlso _XPressEntryAPIClient.State = ServiceModel.CommunicationState.Opened Then
+                If m_bSubscribed AndAlso _XPressEntryAPIClient IsNot Nothing AndAlso _XPressEntryAPIClient.State = System.ServiceModel.CommunicationState.Opened Then
                     _XPressEntryAPIClient.UnsubscribeClient()
                 End If
 
                 'Close
-                If _XPressEntryAPIClient IsNot Nothing AndAlso _XPressEntryAPIClient.State = ServiceModel.CommunicationState.Opened Then
+                If _XPressEntryAPIClient IsNot Nothing AndAlso _XPressEntryAPIClient.State = System.ServiceModel.CommunicationState.Opened Then
                     ' Closing and clearing the field happen only for an Opened channel. In any
                     ' other state, Close is not called and the field keeps its reference.
                     _XPressEntryAPIClient.Close()
@@ -290,11 +290,7 @@ Partial Public Class cXPressEntryAPIServiceInterface
         _XPressEntryAPIInstance(False).RunStartupImportIfRequired()
     End Sub
 
-    ''' <summary>
-    ''' This is the one member in the region without an Implements clause. It is Public by default,
-    ''' so it can be called only through this class type, not through any of the interfaces.
-    ''' </summary>
-    Function GetConnectedReaderStreams() As List(Of ReaderData)
+    Function GetConnectedReaderStreams() As List(Of ReaderData) Implements IXPressEntryAPI.GetConnectedReaderStreams
         Return (_XPressEntryAPIInstance(False).GetConnectedReaderStreams())
     End Function
 
@@ -439,8 +435,8 @@ Partial Public Class cXPressEntryAPIServiceInterface
 
     Function GetQuestionnaireHistory(lstActFormID As List(Of Integer),
                                      ByRef sErr As String,
-                                     dtTo As Date,
-                                     dtFrom As Date,
+                                     Optional dtTo As Date = Nothing,
+                                     Optional dtFrom As Date = Nothing,
                                      Optional iUserID As Integer = -1,
                                      Optional iCompanyID As Integer = -1,
                                      Optional iReaderID As Integer = -1,
@@ -484,11 +480,7 @@ Partial Public Class cXPressEntryAPIServiceInterface
                                                 ByRef sErr As String) As List(Of UserLastZoneData) Implements IXPressEntryAPI.GetZoneOccupantsAsUserLastZoneData
         Return (_XPressEntryAPIInstance(False).GetZoneOccupantsAsUserLastZoneData(lstZoneIDs, sFilter, iLimit, sErr))
     End Function
-    ''' <summary>
-    ''' The member name differs from the interface member. Callers going through IXPressEntryAPI use
-    ''' GetUserLastZoneLastChanged.
-    ''' </summary>
-    Function GetZoneLastChanged() As String Implements IXPressEntryAPI.GetUserLastZoneLastChanged
+    Function GetZoneLastChanged() As String Implements IXPressEntryAPI.GetZoneLastChanged
         Return _XPressEntryAPIInstance(False).GetZoneLastChanged()
     End Function
 

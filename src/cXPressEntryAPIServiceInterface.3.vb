@@ -91,17 +91,6 @@ Partial Public Class cXPressEntryAPIServiceInterface
     End Sub
 
     ''' <summary>
-    ''' No server call is made here; the event is only relayed to local subscribers.
-    ''' </summary>
-    Public Sub OnUserHistoryClicked(filterString As String) Implements IXPressEntryAPI.OnUserHistoryClicked
-        RaiseEvent OnUserHistoryClickedEvent(filterString)
-    End Sub
-
-    Public Sub OnShowErrorMessage(smsg As String) Implements IXPressEntryAPI.OnShowErrorMessage
-        RaiseEvent OnShowErrorMessageEvent(smsg)
-    End Sub
-
-    ''' <summary>
     ''' mvd is ByRef, so the server call may replace the caller's object, not just fill it in.
     ''' </summary>
     Public Function GetMapViewSummary(ByRef mvd As MapViewSummaryData, ByRef sErr As String) As Boolean Implements IXPressEntryAPI.GetMapViewSummary

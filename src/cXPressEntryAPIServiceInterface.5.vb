@@ -114,12 +114,7 @@ Partial Public Class cXPressEntryAPIServiceInterface
             Return Me.Channel.GetIDScanLicense(sErr)
         End Function
 
-        ''' <summary>
-        ''' Because this has no Implements clause, callers holding only an IXPressEntryCommonAPI
-        ''' reference cannot reach it. The operation itself comes from the channel's IXPressEntryAPI
-        ''' contract.
-        ''' </summary>
-        Public Function GetIDScanMRZLicense(ByRef sErr As String) As String
+        Public Function GetIDScanMRZLicense(ByRef sErr As String) As String Implements IXPressEntryCommonAPI.GetIDScanMRZLicense
             Return Me.Channel.GetIDScanMRZLicense(sErr)
         End Function
 
@@ -155,14 +150,14 @@ Partial Public Class cXPressEntryAPIServiceInterface
             Return CType(Me.Channel, IXPressEntryEvents).GetUsersWithIncrement(iUserID, iLImit, iPage, sFilter, iTotal, sErr)
         End Function
 
-        Public Function GetBadgeActivity(iLimit As Integer, iOffset As Integer, Optional ByRef sErr As String = "") As List(Of ActivityData) Implements IXPressEntryCommonAPI.GetBadgeActivity
+        Public Overloads Function GetBadgeActivity(iLimit As Integer, iOffset As Integer, Optional ByRef sErr As String = "") As List(Of ActivityData) Implements IXPressEntryCommonAPI.GetBadgeActivity
             Return Me.Channel.GetBadgeActivity(iLimit, iOffset, sErr)
         End Function
 
         ''' <summary>
         ''' lUDFs defaults to Nothing and is sent as such.
         ''' </summary>
-        Public Function GetBadgeActivityDataTable(iLimit As Integer, iOffset As Integer, Optional ByRef sErr As String = "", Optional ByVal lUDFs As List(Of UDFData) = Nothing) As DataTable Implements IXPressEntryCommonAPI.GetBadgeActivityDataTable
+        Public Overloads Function GetBadgeActivityDataTable(iLimit As Integer, iOffset As Integer, Optional ByRef sErr As String = "", Optional ByVal lUDFs As List(Of UDFData) = Nothing) As DataTable Implements IXPressEntryCommonAPI.GetBadgeActivityDataTable
             Return Me.Channel.GetBadgeActivityDataTable(iLimit, iOffset, sErr, lUDFs)
         End Function
 
@@ -307,6 +302,10 @@ Partial Public Class cXPressEntryAPIServiceInterface
             RaiseEvent OnShowErrorMessage(smsg)
         End Sub
 
+        Public Sub RaiseOnServiceStatusChanged(bConnected As Boolean, iConnectedStatus As modXPEDataTypes.CONNECTION_STATUS, sMsg As String) Implements IXPressEntryAPI.RaiseOnServiceStatusChanged
+            RaiseEvent OnServiceStatusChanged(bConnected, iConnectedStatus, sMsg)
+        End Sub
+
         Public Sub RFID_NotifyReaderActuateRelay(bOpenGate As Boolean, iReaderID As Integer, iAntennaId As Integer, iSeconds As Integer) Implements IRalvariaRFIDReaders.RFID_NotifyReaderActuateRelay
             CType(Me.Channel, IRalvariaRFIDReaders).RFID_NotifyReaderActuateRelay(bOpenGate, iReaderID, iAntennaId, iSeconds)
         End Sub
@@ -416,6 +415,10 @@ Partial Public Class cXPressEntryAPIServiceInterface
 
         Public Function LoadEvent(iEventID As Integer, ByRef sErr As String) As EventData Implements IXPressEntryCommonAPI.LoadEvent
             Return CType(Me.Channel, IXPressEntryEvents).LoadEvent(iEventID, sErr)
+        End Function
+
+        Public Function GetDataObjects(Args As cBaseArgs, ByRef sErr As String) As List(Of BaseData) Implements IXPressEntryEvents.GetDataObjects
+            Return Me.Channel.GetDataObjects(Args, sErr)
         End Function
 
 

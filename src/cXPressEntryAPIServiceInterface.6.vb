@@ -4,8 +4,8 @@ Option Strict On
 
 Imports System.ServiceModel
 Imports XPressEntry
-Imports Telaeris.Models
-Imports Telaeris.Models.modXPEModelDataTypes
+Imports Ralvaria.Models
+Imports Ralvaria.Models.modXPEModelDataTypes
 
 Partial Public Class cXPressEntryAPIServiceInterface
 
@@ -165,7 +165,7 @@ Partial Public Class cXPressEntryAPIServiceInterface
         ''' iReaderID is ByRef, so the value set by the service comes back through the reply.
         ''' Read it only when the call returns True.
         ''' </summary>
-        Public Overloads Function CreateReader(rdr As Telaeris.Models.ReaderData, bCreateDoor As Boolean, ByRef iReaderID As Integer, ByRef sErr As String) As Boolean Implements XPressEntry.IXPressEntryAPI.CreateReader
+        Public Overloads Function CreateReader(rdr As Ralvaria.Models.ReaderData, bCreateDoor As Boolean, ByRef iReaderID As Integer, ByRef sErr As String) As Boolean Implements XPressEntry.IXPressEntryAPI.CreateReader
             Return MyBase.Channel.CreateReader(rdr, bCreateDoor, iReaderID, sErr)
         End Function
 

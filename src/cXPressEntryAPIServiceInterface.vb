@@ -2,13 +2,13 @@ Imports System.Net.Security
 Imports System.Security.Cryptography.X509Certificates
 Imports System.Security.Principal
 Imports System.ServiceModel
-Imports Telaeris.Models
-Imports Telaeris.Utilities
+Imports Ralvaria.Models
+Imports Ralvaria.Utilities
 Imports XPressEntry
 
 <CallbackBehavior(IncludeExceptionDetailInFaults:=True, UseSynchronizationContext:=False, ConcurrencyMode:=ConcurrencyMode.Multiple)>
 Partial Public Class cXPressEntryAPIServiceInterface
-    Implements IXPressEntryAPI, IXPressEntryAPICallbacks, IXPressEntryEventsCallbacks, ITelaerisRFIDCallbacks, IDisposable
+    Implements IXPressEntryAPI, IXPressEntryAPICallbacks, IXPressEntryEventsCallbacks, IRalvariaRFIDCallbacks, IDisposable
 
     Private _XPressEntryAPIClient As XPressEntryAPIClient = Nothing
     Private m_bSubscribed As Boolean = False
@@ -392,16 +392,16 @@ Partial Public Class cXPressEntryAPIServiceInterface
     End Sub
 
 
-    Public Sub UpdateUIFromRFIDReaderChanges(iConnectionStatus As Integer, localId As Integer) Implements ITelaerisRFIDCallbacks.UpdateUIFromRFIDReaderChanges
+    Public Sub UpdateUIFromRFIDReaderChanges(iConnectionStatus As Integer, localId As Integer) Implements IRalvariaRFIDCallbacks.UpdateUIFromRFIDReaderChanges
         RaiseEvent OnUpdateUIFromRFIDReaderChanges(iConnectionStatus, localId)
 
     End Sub
 
-    Public Sub UpdateUIActuateRelay(iRFIDReaderID As Integer, bSuccess As Boolean, bOn As Boolean, iPort As Integer, sErr As String) Implements ITelaerisRFIDCallbacks.UpdateUIActuateRelay
+    Public Sub UpdateUIActuateRelay(iRFIDReaderID As Integer, bSuccess As Boolean, bOn As Boolean, iPort As Integer, sErr As String) Implements IRalvariaRFIDCallbacks.UpdateUIActuateRelay
         RaiseEvent OnUpdateUIActuateRelay(iRFIDReaderID, bSuccess, bOn, iPort, sErr)
     End Sub
 
-    Public Sub UpdateUiFromFreedomBoardUpdated(iRFID As Integer, iBadges As Integer, iBadgelength As Integer, iCurrentIndex As Integer) Implements ITelaerisRFIDCallbacks.UpdateUiFromFreedomBoardUpdated
+    Public Sub UpdateUiFromFreedomBoardUpdated(iRFID As Integer, iBadges As Integer, iBadgelength As Integer, iCurrentIndex As Integer) Implements IRalvariaRFIDCallbacks.UpdateUiFromFreedomBoardUpdated
         RaiseEvent OnUpdateUiFromFreedomBoardUpdated(iRFID, iBadges, iBadgelength, iCurrentIndex)
     End Sub
 
