@@ -15,7 +15,7 @@ Module Program
         AddHandler api.OnMessageToClients, Sub(sMsg) Console.WriteLine("Message to clients: " & sMsg)
         AddHandler api.ActivityCreated, Sub(lst) Console.WriteLine("Activities created: " & lst.Count)
         AddHandler api.OnAlertEvents, Sub(lst, iQueueCount) Console.WriteLine("Alerts: {0}, {1} queued", lst.Count, iQueueCount)
-        AddHandler api.OnShowErrorMessage, Sub(sMsg) Console.WriteLine("Error message: " & sMsg)
+        AddHandler api.OnShowErrorMessageEvent, Sub(sMsg) Console.WriteLine("Error message: " & sMsg)
 
         Dim sErr As String = ""
         Dim status = api.CheckServiceConnection(True, sErr)

@@ -280,7 +280,7 @@ Partial Public Class cXPressEntryAPIServiceInterface
     Public Sub ShowErrorMessage(sMsg As String) Implements IXPressEntryAPICallbacks.ShowErrorMessage
         ' Raised on the calling thread, like OnRFIDMessage. The message is not forwarded to
         ' _XPressEntryAPIInstance.
-        RaiseEvent OnShowErrorMessage(sMsg)
+        RaiseEvent OnShowErrorMessageEvent(sMsg)
     End Sub
     Sub UpdateCachedVersionsResponse() Implements IXPressEntryAPICallbacks.UpdateCachedVersionsResponse
         _XPressEntryAPIInstance(False).UpdateCachedVersionsResponse()

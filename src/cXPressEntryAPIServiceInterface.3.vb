@@ -91,6 +91,17 @@ Partial Public Class cXPressEntryAPIServiceInterface
     End Sub
 
     ''' <summary>
+    ''' No server call is made here; the event is only relayed to local subscribers.
+    ''' </summary>
+    Public Sub OnUserHistoryClicked(filterString As String)
+        RaiseEvent OnUserHistoryClickedEvent(filterString)
+    End Sub
+
+    Public Sub OnShowErrorMessage(smsg As String)
+        RaiseEvent OnShowErrorMessageEvent(smsg)
+    End Sub
+
+    ''' <summary>
     ''' mvd is ByRef, so the server call may replace the caller's object, not just fill it in.
     ''' </summary>
     Public Function GetMapViewSummary(ByRef mvd As MapViewSummaryData, ByRef sErr As String) As Boolean Implements IXPressEntryAPI.GetMapViewSummary

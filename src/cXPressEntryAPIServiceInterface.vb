@@ -68,8 +68,8 @@ Partial Public Class cXPressEntryAPIServiceInterface
     Public Event OnSettingsSaved As IXPressEntryAPI.OnSettingsSavedEventHandler Implements IXPressEntryAPI.OnSettingsSaved
     Public Event OnUDFsUpdated As IXPressEntryAPI.OnUDFsUpdatedEventHandler Implements IXPressEntryAPI.OnUDFsUpdated
     Public Event OnNewQuestionnaireActivity As IXPressEntryAPI.NewQuestionnaireActivityEventHandler Implements IXPressEntryAPI.NewQuestionnaireActivity
-    Public Event OnUserHistoryClicked As IXPressEntryAPI.OnUserHistoryClickedEventHandler Implements IXPressEntryAPI.OnUserHistoryClicked
-    Public Event OnShowErrorMessage As IXPressEntryAPI.OnShowErrorMessageEventHandler Implements IXPressEntryAPI.OnShowErrorMessage
+    Public Event OnUserHistoryClickedEvent As IXPressEntryAPI.OnUserHistoryClickedEventHandler Implements IXPressEntryAPI.OnUserHistoryClicked
+    Public Event OnShowErrorMessageEvent As IXPressEntryAPI.OnShowErrorMessageEventHandler Implements IXPressEntryAPI.OnShowErrorMessage
 
     Public Sub New(ByVal sHostName As String, sUsername As String, sPassword As String)
         m_sServiceHostName = sHostName

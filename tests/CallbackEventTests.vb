@@ -14,7 +14,8 @@ Public Class CallbackEventTests
         AddHandler svc.ActivityCreated, Sub(lst) seen.Add(lst)
         AddHandler svc.OnEventModified, Sub(iEventID) seen.Add(iEventID)
         AddHandler svc.OnRFIDMessage, Sub(lvl, sMsg, sIP, iType, iReader) seen.Add(sIP & "/" & iReader)
-        AddHandler svc.OnShowErrorMessage, Sub(sMsg) seen.Add(sMsg)
+        AddHandler svc.OnShowErrorMessageEvent, Sub(sMsg) seen.Add(sMsg)
+        AddHandler svc.OnUserHistoryClickedEvent, Sub(sFilter) seen.Add(sFilter)
 
         ' Called through the callback interfaces, as the service's duplex channel calls them.
         CType(svc, IXPressEntryAPICallbacks).MessageToClients("hello")
@@ -23,8 +24,11 @@ Public Class CallbackEventTests
         CType(svc, IXPressEntryEventsCallbacks).EventModified(42)
         CType(svc, IRalvariaRFIDCallbacks).RFIDMessage(LOG_TYPE.Info, "tag", "reader1:5084", 2, 9)
         CType(svc, IXPressEntryAPICallbacks).ShowErrorMessage("boom")
+        ' The class's own relays, which make no server call.
+        svc.OnUserHistoryClicked("UserID = 7")
+        svc.OnShowErrorMessage("local")
 
-        Assert.Equal(New Object() {"hello", 3, activities, 42, "reader1:5084/9", "boom"}, seen.ToArray())
+        Assert.Equal(New Object() {"hello", 3, activities, 42, "reader1:5084/9", "boom", "UserID = 7", "local"}, seen.ToArray())
     End Sub
 
 End Class
