@@ -164,6 +164,7 @@ End Class
 Public Class cCheckIfServiceIsAvailable
     Private m_Instance As cXPressEntryAPIServiceInterface = Nothing
     Private tmrCheck As System.Threading.Timer = Nothing
+    Private m_oTimerLock As New Object
 
     Public Sub New(ByVal cInstance As cXPressEntryAPIServiceInterface)
         m_Instance = cInstance
@@ -174,14 +175,16 @@ Public Class cCheckIfServiceIsAvailable
     End Sub
 
     Public Sub StopRunning()
-        If Not tmrCheck Is Nothing Then
-            ' Stopping the timer before Dispose keeps any further callback from being queued.
-            ' Clearing the field makes the re-arm guards in CheckService skip, so a later pass
-            ' does not schedule another check.
-            tmrCheck.Change(Threading.Timeout.Infinite, Threading.Timeout.Infinite)
-            tmrCheck.Dispose()
-            tmrCheck = Nothing
-        End If
+        SyncLock m_oTimerLock
+            If Not tmrCheck Is Nothing Then
+                ' Stopping the timer before Dispose keeps any further callback from being queued.
+                ' Clearing the field under the lock makes the re-arm guards in CheckService skip,
+                ' so a pass that is still running does not schedule another check.
+                tmrCheck.Change(Threading.Timeout.Infinite, Threading.Timeout.Infinite)
+                tmrCheck.Dispose()
+                tmrCheck = Nothing
+            End If
+        End SyncLock
     End Sub
 
     Private Sub CheckService(ByVal state As Object)
@@ -209,13 +212,17 @@ Public Class cCheckIfServiceIsAvailable
                 End If
 
             End If
-            ' Both branches re-arm with the same 2000 ms delay. Checking the field first
-            ' avoids re-arming after StopRunning has cleared it.
-            If Not tmrCheck Is Nothing Then tmrCheck.Change(2000, Threading.Timeout.Infinite)
+            ' Both branches re-arm with the same 2000 ms delay. Checking the field under the
+            ' lock that StopRunning takes avoids re-arming after StopRunning has cleared it.
+            SyncLock m_oTimerLock
+                If Not tmrCheck Is Nothing Then tmrCheck.Change(2000, Threading.Timeout.Infinite)
+            End SyncLock
 
         Else
             If Not m_Instance Is Nothing Then m_Instance.RaiseOnServiceStatusChanged(False, ret, sError)
-            If Not tmrCheck Is Nothing Then tmrCheck.Change(2000, Threading.Timeout.Infinite)
+            SyncLock m_oTimerLock
+                If Not tmrCheck Is Nothing Then tmrCheck.Change(2000, Threading.Timeout.Infinite)
+            End SyncLock
         End If
     End Sub
 End Class

@@ -51,7 +51,6 @@ Public Class ServiceConnectionTests
         End While
         Assert.False(reports.IsEmpty, "no report within 5 s")
         Assert.DoesNotContain(False, reports)
-        Thread.Sleep(200) ' lets the pass that reported re-arm its timer
         stopCheck()
         Dim reported = reports.Count
         Thread.Sleep(2600)
