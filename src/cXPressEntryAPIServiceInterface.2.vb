@@ -42,16 +42,28 @@ Partial Public Class cXPressEntryAPIServiceInterface
 
                 ' UnsubscribeClient is itself a call over the channel, so it has to come before
                 ' Close: WCF rejects calls on a closed channel. It is attempted only while the
-                ' channel is Opened, and skipped when this client never subscribed.
+                ' channel is Opened, and skipped when this client never subscribed. A service
+                ' that has gone away makes it fail; the channel is still closed or aborted below.
                 If m_bSubscribed AndAlso _XPressEntryAPIClient IsNot Nothing AndAlso _XPressEntryAPIClient.State = System.ServiceModel.CommunicationState.Opened Then
-                    _XPressEntryAPIClient.UnsubscribeClient()
+                    Try
+                        _XPressEntryAPIClient.UnsubscribeClient()
+                    Catch ex As Exception When TypeOf ex Is CommunicationException OrElse TypeOf ex Is TimeoutException
+                    End Try
                 End If
 
                 'Close
-                If _XPressEntryAPIClient IsNot Nothing AndAlso _XPressEntryAPIClient.State = System.ServiceModel.CommunicationState.Opened Then
-                    ' Closing and clearing the field happen only for an Opened channel. In any
-                    ' other state, Close is not called and the field keeps its reference.
-                    _XPressEntryAPIClient.Close()
+                If _XPressEntryAPIClient IsNot Nothing Then
+                    ' An Opened channel is closed; a channel in any other state, or one whose
+                    ' Close fails, is aborted. The field is cleared either way.
+                    Try
+                        If _XPressEntryAPIClient.State = System.ServiceModel.CommunicationState.Opened Then
+                            _XPressEntryAPIClient.Close()
+                        Else
+                            _XPressEntryAPIClient.Abort()
+                        End If
+                    Catch ex As Exception When TypeOf ex Is CommunicationException OrElse TypeOf ex Is TimeoutException
+                        _XPressEntryAPIClient.Abort()
+                    End Try
                     _XPressEntryAPIClient = Nothing
                 End If
             End If
