@@ -106,6 +106,7 @@ Partial Public Class cXPressEntryAPIServiceInterface
     End Sub
 
     Public Sub StartRunningCheck()
+        StopRunningCheck()
         m_cCheckIfServiceIsAvailable = New cCheckIfServiceIsAvailable(Me)
     End Sub
 
