@@ -72,11 +72,7 @@ Partial Public Class cXPressEntryAPIServiceInterface
 
 
         Public Function CheckAndRenewLetsEncryptCertificate() As System.Threading.Tasks.Task(Of Boolean) Implements IXPressEntryServerControls.CheckAndRenewLetsEncryptCertificate
-            ' CheckAndRenewLetsEncryptCertificate belongs to IXPressEntryServerControls, not
-            ' the channel's contract type, so the channel is cast at runtime. The cast throws
-            ' if the channel does not implement that interface.
-            Dim s1 = CType(Channel, IXPressEntryServerControls)
-            Return s1.CheckAndRenewLetsEncryptCertificate()
+            Return Channel.CheckAndRenewLetsEncryptCertificate()
 
         End Function
 

@@ -29,9 +29,7 @@ Partial Public Class cXPressEntryAPIServiceInterface
     End Function
 
     Public Function CheckAndRenewLetsEncryptCertificate() As Task(Of Boolean) Implements IXPressEntryAPI.CheckAndRenewLetsEncryptCertificate
-        ' DirectCast throws InvalidCastException if the instance does not implement
-        ' IXPressEntryServerControls.
-        Return DirectCast(_XPressEntryAPIInstance(False), IXPressEntryServerControls).CheckAndRenewLetsEncryptCertificate()
+        Return _XPressEntryAPIInstance(False).CheckAndRenewLetsEncryptCertificate()
     End Function
 
     ''' <summary>

@@ -131,13 +131,11 @@ Partial Public Class cXPressEntryAPIServiceInterface
         End Function
 
         ''' <summary>
-        ''' The cast selects the IXPressEntryEvents declaration of GetUsers. It works only while the
-        ''' channel's contract includes that interface; otherwise it throws InvalidCastException at
-        ''' run time. iTotalAvailable is ByRef, so the caller reads the server's total from it after
-        ''' the call, and -1 is sent when it is omitted.
+        ''' iTotalAvailable is ByRef, so the caller reads the server's total from it after the call,
+        ''' and -1 is sent when it is omitted.
         ''' </summary>
         Public Function GetUsers(iLimit As Integer, iOffset As Integer, Optional iID As Integer = -1, Optional ByRef sErr As String = "", Optional sFilter As String = "", Optional ByRef iTotalAvailable As Integer = -1, Optional bLoadUDFs As Boolean = False) As List(Of UserData) Implements IXPressEntryCommonAPI.GetUsers
-            Return CType(Me.Channel, IXPressEntryEvents).GetUsers(iLimit, iOffset, iID, sErr, sFilter, iTotalAvailable, bLoadUDFs)
+            Return Me.Channel.GetUsers(iLimit, iOffset, iID, sErr, sFilter, iTotalAvailable, bLoadUDFs)
         End Function
 
 
@@ -147,7 +145,7 @@ Partial Public Class cXPressEntryAPIServiceInterface
         ''' </summary>
         Public Function GetUsersWithIncrement(iUserID As Integer, iLImit As Integer, ByRef iPage As Integer, sFilter As String,
                                               ByRef iTotal As Integer, Optional ByRef sErr As String = "") As List(Of UserData) Implements IXPressEntryCommonAPI.GetUsersWithIncrement
-            Return CType(Me.Channel, IXPressEntryEvents).GetUsersWithIncrement(iUserID, iLImit, iPage, sFilter, iTotal, sErr)
+            Return Me.Channel.GetUsersWithIncrement(iUserID, iLImit, iPage, sFilter, iTotal, sErr)
         End Function
 
         Public Overloads Function GetBadgeActivity(iLimit As Integer, iOffset As Integer, Optional ByRef sErr As String = "") As List(Of ActivityData) Implements IXPressEntryCommonAPI.GetBadgeActivity
@@ -221,19 +219,18 @@ Partial Public Class cXPressEntryAPIServiceInterface
         End Function
 
         ''' <summary>
-        ''' The cast requires the channel's contract to include IRalvariaRFIDReaders. sIPAddress is
-        ''' ByRef and carries the server's value back alongside the returned state.
+        ''' sIPAddress is ByRef and carries the server's value back alongside the returned state.
         ''' </summary>
         Public Function RFID_GetReaderState(iReaderID As Integer, ByRef sIPAddress As String) As Integer Implements IRalvariaRFIDReaders.RFID_GetReaderState
-            Return CType(Me.Channel, IRalvariaRFIDReaders).RFID_GetReaderState(iReaderID, sIPAddress)
+            Return Me.Channel.RFID_GetReaderState(iReaderID, sIPAddress)
         End Function
 
         Public Sub RFID_NotifyReadersDisconnect(iReaderID As Integer) Implements IRalvariaRFIDReaders.RFID_NotifyReadersDisconnect
-            CType(Me.Channel, IRalvariaRFIDReaders).RFID_NotifyReadersDisconnect(iReaderID)
+            Me.Channel.RFID_NotifyReadersDisconnect(iReaderID)
         End Sub
 
         Public Sub RFID_NotifyReadersRemoval(iReaderID As Integer) Implements IRalvariaRFIDReaders.RFID_NotifyReadersRemoval
-            CType(Me.Channel, IRalvariaRFIDReaders).RFID_NotifyReadersRemoval(iReaderID)
+            Me.Channel.RFID_NotifyReadersRemoval(iReaderID)
         End Sub
 
         ''' <summary>
@@ -241,27 +238,23 @@ Partial Public Class cXPressEntryAPIServiceInterface
         ''' a missing list happens on the server.
         ''' </summary>
         Public Sub RFID_NotifyReadersToUpdatePersonel(Optional lsBadgeNo As System.Collections.Generic.List(Of BadgeData) = Nothing, Optional lsBadgesToDelete As List(Of String) = Nothing) Implements IRalvariaRFIDReaders.RFID_NotifyReadersToUpdatePersonel
-            CType(Me.Channel, IRalvariaRFIDReaders).RFID_NotifyReadersToUpdatePersonel(lsBadgeNo, lsBadgesToDelete)
+            Me.Channel.RFID_NotifyReadersToUpdatePersonel(lsBadgeNo, lsBadgesToDelete)
         End Sub
 
         Public Sub RFID_NotifyReadersToDeleteActivities(iReaderId As Integer) Implements IRalvariaRFIDReaders.RFID_NotifyReadersToDeleteActivities
-            CType(Me.Channel, IRalvariaRFIDReaders).RFID_NotifyReadersToDeleteActivities(iReaderId)
+            Me.Channel.RFID_NotifyReadersToDeleteActivities(iReaderId)
         End Sub
 
         Public Sub RFID_UpdateOrCreateReaderThreadsFromDatabase(Optional iReaderID As Integer = -1) Implements IRalvariaRFIDReaders.RFID_UpdateOrCreateReaderThreadsFromDatabase
-            CType(Me.Channel, IRalvariaRFIDReaders).RFID_UpdateOrCreateReaderThreadsFromDatabase(iReaderID)
+            Me.Channel.RFID_UpdateOrCreateReaderThreadsFromDatabase(iReaderID)
         End Sub
 
         Public Sub RFID_NotifyReaderToRestoreFactoryDefaults(iReaderID As Integer) Implements IRalvariaRFIDReaders.RFID_NotifyReaderToRestoreFactoryDefaults
-            CType(Me.Channel, IRalvariaRFIDReaders).RFID_NotifyReaderToRestoreFactoryDefaults(iReaderID)
+            Me.Channel.RFID_NotifyReaderToRestoreFactoryDefaults(iReaderID)
         End Sub
 
-        ''' <summary>
-        ''' The DataManager members require the channel's contract to include
-        ''' IXPressEntryDataManagerControls; otherwise the cast throws InvalidCastException.
-        ''' </summary>
         Public Sub DataManagerRestartAll() Implements IXPressEntryDataManagerControls.DataManagerRestartAll
-            CType(Me.Channel, IXPressEntryDataManagerControls).DataManagerRestartAll()
+            Me.Channel.DataManagerRestartAll()
         End Sub
 
         ''' <summary>
@@ -270,11 +263,11 @@ Partial Public Class cXPressEntryAPIServiceInterface
         ''' built.
         ''' </summary>
         Public Sub DataManagerSettingsUpdated(DMGuid As Guid, htSettings As Hashtable) Implements IXPressEntryDataManagerControls.DataManagerSettingsUpdated
-            CType(Me.Channel, IXPressEntryDataManagerControls).DataManagerSettingsUpdated(DMGuid, htSettings)
+            Me.Channel.DataManagerSettingsUpdated(DMGuid, htSettings)
         End Sub
 
         Public Sub DataManagerTableStateChanged(DMGuid As System.Guid, sKey As String, sValue As String) Implements IXPressEntryDataManagerControls.DataManagerTableStateChanged
-            CType(Me.Channel, IXPressEntryDataManagerControls).DataManagerTableStateChanged(DMGuid, sKey, sValue)
+            Me.Channel.DataManagerTableStateChanged(DMGuid, sKey, sValue)
         End Sub
 
         Public Sub XPESettingsUpdated(settings As cSettingsVariables) Implements IXPressEntryAPI.XPESettingsUpdated
@@ -307,11 +300,11 @@ Partial Public Class cXPressEntryAPIServiceInterface
         End Sub
 
         Public Sub RFID_NotifyReaderActuateRelay(bOpenGate As Boolean, iReaderID As Integer, iAntennaId As Integer, iSeconds As Integer) Implements IRalvariaRFIDReaders.RFID_NotifyReaderActuateRelay
-            CType(Me.Channel, IRalvariaRFIDReaders).RFID_NotifyReaderActuateRelay(bOpenGate, iReaderID, iAntennaId, iSeconds)
+            Me.Channel.RFID_NotifyReaderActuateRelay(bOpenGate, iReaderID, iAntennaId, iSeconds)
         End Sub
 
         Public Sub DataManagerRunSync(DMGuid As Guid, st As SyncType) Implements IXPressEntryDataManagerControls.DataManagerRunSync
-            CType(Me.Channel, IXPressEntryDataManagerControls).DataManagerRunSync(DMGuid, st)
+            Me.Channel.DataManagerRunSync(DMGuid, st)
         End Sub
 
         Public Sub UpdateCachedVersionsResponse() Implements IXPressEntryAPIControls.UpdateCachedVersionsResponse
@@ -342,20 +335,16 @@ Partial Public Class cXPressEntryAPIServiceInterface
             Return Me.Channel.GetAllDoors(sErr)
         End Function
 
-        ''' <summary>
-        ''' The muster members cast to the fully qualified XPressEntry.IXPressEntryMusterAPI. Each
-        ''' one needs that interface on the channel's contract.
-        ''' </summary>
         Public Function CancelMuster(iMusterSiteID As Integer, ByRef sErr As String) As Boolean Implements IXPressEntryCommonAPI.CancelMuster
-            Return CType(Me.Channel, XPressEntry.IXPressEntryMusterAPI).CancelMuster(iMusterSiteID, sErr)
+            Return Me.Channel.CancelMuster(iMusterSiteID, sErr)
         End Function
 
         Public Function FinishMuster(iMusterSiteID As Integer, iExistingMusterID As Integer, sMusterName As String, sMusterDescription As String, bExisting As Boolean, ByRef sErr As String) As Boolean Implements IXPressEntryCommonAPI.FinishMuster
-            Return CType(Me.Channel, XPressEntry.IXPressEntryMusterAPI).FinishMuster(iMusterSiteID, iExistingMusterID, sMusterName, sMusterDescription, bExisting, sErr)
+            Return Me.Channel.FinishMuster(iMusterSiteID, iExistingMusterID, sMusterName, sMusterDescription, bExisting, sErr)
         End Function
 
         Public Function GetMissingMusterUsers(iMusterSiteID As Integer, sFilter As String, iLimit As Integer, ByRef sErr As String) As List(Of UserData) Implements IXPressEntryCommonAPI.GetMissingMusterUsers
-            Return CType(Me.Channel, XPressEntry.IXPressEntryMusterAPI).GetMissingMusterUsers(iMusterSiteID, sFilter, iLimit, sErr)
+            Return Me.Channel.GetMissingMusterUsers(iMusterSiteID, sFilter, iLimit, sErr)
         End Function
 
         ''' <summary>
@@ -363,15 +352,15 @@ Partial Public Class cXPressEntryAPIServiceInterface
         ''' sWhere is sent as-is.
         ''' </summary>
         Public Function GetMusterActivity(dMoreRecentThan As Date, iMusterSite As Integer, Optional sWhere As String = "", Optional iRecordLimit As Integer = 200, Optional bShowImages As Boolean = False) As DataTable Implements IXPressEntryCommonAPI.GetMusterActivity
-            Return CType(Me.Channel, XPressEntry.IXPressEntryMusterAPI).GetMusterActivity(dMoreRecentThan, iMusterSite, sWhere, iRecordLimit, bShowImages)
+            Return Me.Channel.GetMusterActivity(dMoreRecentThan, iMusterSite, sWhere, iRecordLimit, bShowImages)
         End Function
 
         Public Function GetMusterSites(ByRef sErr As String) As List(Of MusterSiteData) Implements IXPressEntryCommonAPI.GetMusterSites
-            Return CType(Me.Channel, XPressEntry.IXPressEntryMusterAPI).GetMusterSites(sErr)
+            Return Me.Channel.GetMusterSites(sErr)
         End Function
 
         Public Function GetScannedMusterUsers(iMusterSiteID As Integer, sFilter As String, iLimit As Integer, ByRef sErr As String) As List(Of MusterActivityData) Implements IXPressEntryCommonAPI.GetScannedMusterUsers
-            Return CType(Me.Channel, XPressEntry.IXPressEntryMusterAPI).GetScannedMusterUsers(iMusterSiteID, sFilter, iLimit, sErr)
+            Return Me.Channel.GetScannedMusterUsers(iMusterSiteID, sFilter, iLimit, sErr)
         End Function
 
         ''' <summary>
@@ -379,15 +368,15 @@ Partial Public Class cXPressEntryAPIServiceInterface
         ''' agree with each other as the caller supplies them.
         ''' </summary>
         Public Function MusterUser(iMusterSiteID As Integer, iStartZoneID As Integer, iMusterZoneID As Integer, dtTime As Date, iUserID As Integer, sUsername As String, iBadgeID As Integer, sBadgeNo As String, iReaderID As Integer, ByRef sErr As String) As Boolean Implements IXPressEntryCommonAPI.MusterUser
-            Return CType(Me.Channel, XPressEntry.IXPressEntryMusterAPI).MusterUser(iMusterSiteID, iStartZoneID, iMusterZoneID, dtTime, iUserID, sUsername, iBadgeID, sBadgeNo, iReaderID, sErr)
+            Return Me.Channel.MusterUser(iMusterSiteID, iStartZoneID, iMusterZoneID, dtTime, iUserID, sUsername, iBadgeID, sBadgeNo, iReaderID, sErr)
         End Function
 
         Public Function MusterUsers(lMusterActivities As List(Of MusterActivityData), ByRef sErr As String) As Boolean Implements IXPressEntryCommonAPI.MusterUsers
-            Return CType(Me.Channel, XPressEntry.IXPressEntryMusterAPI).MusterUsers(lMusterActivities, sErr)
+            Return Me.Channel.MusterUsers(lMusterActivities, sErr)
         End Function
 
         Public Function ResetMuster(iMusterSiteID As Integer, ByRef sErr As String) As Boolean Implements IXPressEntryCommonAPI.ResetMuster
-            Return CType(Me.Channel, XPressEntry.IXPressEntryMusterAPI).ResetMuster(iMusterSiteID, sErr)
+            Return Me.Channel.ResetMuster(iMusterSiteID, sErr)
         End Function
 
         ''' <summary>
@@ -395,26 +384,23 @@ Partial Public Class cXPressEntryAPIServiceInterface
         ''' Read them only after the call returns.
         ''' </summary>
         Public Function GetMusterCounts(iMusterSiteID As Integer, ByRef iScannedCount As Integer, ByRef iMissingCount As Integer, ByRef sErr As String) As Boolean Implements IXPressEntryCommonAPI.GetMusterCounts
-            Return CType(Me.Channel, XPressEntry.IXPressEntryMusterAPI).GetMusterCounts(iMusterSiteID, iScannedCount, iMissingCount, sErr)
+            Return Me.Channel.GetMusterCounts(iMusterSiteID, iScannedCount, iMissingCount, sErr)
         End Function
 
         Public Function SendHandheldControlMessage(lstReaderIDs As List(Of Integer), iControlMessage As Integer, iUserID As Integer, sMsg As String) As Boolean Implements IXPressEntryCommonAPI.SendHandheldControlMessage
             Return Me.Channel.SendHandheldControlMessage(lstReaderIDs, iControlMessage, iUserID, sMsg)
         End Function
 
-        ''' <summary>
-        ''' The event members go through IXPressEntryEvents, just as GetUsers does.
-        ''' </summary>
         Public Function DeleteEvent(iEventID As Integer, ByRef sErr As String) As Boolean Implements IXPressEntryCommonAPI.DeleteEvent
-            Return CType(Me.Channel, IXPressEntryEvents).DeleteEvent(iEventID, sErr)
+            Return Me.Channel.DeleteEvent(iEventID, sErr)
         End Function
 
         Public Function ListEvents(sSearchVal As String, bIncludeArchived As Boolean, bOnlyUpcomingEvents As Boolean, ByRef sErr As String) As List(Of EventData) Implements IXPressEntryCommonAPI.ListEvents
-            Return CType(Me.Channel, IXPressEntryEvents).ListEvents(sSearchVal, bIncludeArchived, bOnlyUpcomingEvents, sErr)
+            Return Me.Channel.ListEvents(sSearchVal, bIncludeArchived, bOnlyUpcomingEvents, sErr)
         End Function
 
         Public Function LoadEvent(iEventID As Integer, ByRef sErr As String) As EventData Implements IXPressEntryCommonAPI.LoadEvent
-            Return CType(Me.Channel, IXPressEntryEvents).LoadEvent(iEventID, sErr)
+            Return Me.Channel.LoadEvent(iEventID, sErr)
         End Function
 
         Public Function GetDataObjects(Args As cBaseArgs, ByRef sErr As String) As List(Of BaseData) Implements IXPressEntryEvents.GetDataObjects

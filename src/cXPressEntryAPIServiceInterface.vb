@@ -122,9 +122,9 @@ Partial Public Class cXPressEntryAPIServiceInterface
         Try
 
             If bLoggingIn = True Then
-                CType(_XPressEntryAPIInstance(False), IXPressEntryCommonAPI).SilentPing()
+                _XPressEntryAPIInstance(False).SilentPing()
             Else
-                CType(_XPressEntryAPIInstance(True), IXPressEntryCommonAPI).SilentPing()
+                _XPressEntryAPIInstance(True).SilentPing()
             End If
             iStatus = modXPEDataTypes.CONNECTION_STATUS.Connected
         Catch mse As EndpointNotFoundException
@@ -332,7 +332,7 @@ Partial Public Class cXPressEntryAPIServiceInterface
 
         RaiseEvent OnServiceStatusChanged(bConnected, iConnectedStatus, sMsg)
         If iConnectedStatus = modXPEDataTypes.CONNECTION_STATUS.CloudLoginNotAuthenticated AndAlso m_bSubscribed Then
-            CType(_XPressEntryAPIInstance(False), IXPressEntryCommonAPI).SubscribeClient(m_sClientName)
+            _XPressEntryAPIInstance(False).SubscribeClient(m_sClientName)
         End If
         iLastConnectedStatus = iConnectedStatus
     End Sub
