@@ -303,10 +303,7 @@ E0:
     End Function
 
 
-    ''' <summary>
-    ''' The default of -1 matches INVALID_ID.
-    ''' </summary>
-    Public Function NullToInt(ByVal vArg As Object, Optional ByVal bDefault As Integer = -1) As Integer
+    Public Function NullToInt(ByVal vArg As Object, Optional ByVal bDefault As Integer = INVALID_ID) As Integer
         Return NullToInteger(vArg, bDefault)
     End Function
     Public Function NullToString(ByVal vArg As Object, Optional ByVal sDefault As String = "") As String
@@ -328,7 +325,7 @@ E0:
     End Function
 
     Public Function NullToInteger(ByVal Value As Object, _
-                                   Optional ByVal iDefault As Integer = -1) As Integer
+                                   Optional ByVal iDefault As Integer = INVALID_ID) As Integer
         NullToInteger = iDefault
         Try
             If Not IsDBNull(Value) = True Then
