@@ -303,8 +303,8 @@ E0:
     End Function
 
 
-    Public Function NullToInt(ByVal vArg As Object, Optional ByVal bDefault As Integer = INVALID_ID) As Integer
-        Return NullToInteger(vArg, bDefault)
+    Public Function NullToInt(ByVal vArg As Object, Optional ByVal iDefault As Integer = INVALID_ID) As Integer
+        Return NullToInteger(vArg, iDefault)
     End Function
     Public Function NullToString(ByVal vArg As Object, Optional ByVal sDefault As String = "") As String
         ' This preset is what the caller gets when CStr throws, because the empty Catch leaves
