@@ -186,7 +186,7 @@ Public Class cCheckIfServiceIsAvailable
     Private Sub CheckService(ByVal state As Object)
         Dim sError As String = ""
 
-        ' With no instance, the check reports CONNECTION_LOST with an empty error string and
+        ' With no instance, the status is CONNECTION_LOST, nothing is reported and the check
         ' keeps re-arming.
         Dim ret As CONNECTION_STATUS = CONNECTION_STATUS.CONNECTION_LOST
         If Not m_Instance Is Nothing Then
