@@ -15,11 +15,6 @@ Partial Public Class cXPressEntryAPIServiceInterface
     Implements IDisposable
 
 
-#Region "Fields"
-
-
-#End Region
-
 #Region "Methods"
 
     Public Function GetPictures(lstUserIds As List(Of Integer), lstPictureIds As List(Of Integer), bPicture As Boolean, bThumbnail As Boolean, bTiny As Boolean, ByRef sErr As String) As List(Of PictureData) Implements IXPressEntryAPI.GetPictures
