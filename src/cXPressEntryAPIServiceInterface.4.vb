@@ -1,7 +1,0 @@
-Imports XPressEntry
-
-Partial Public Class cXPressEntryAPIServiceInterface
-    Implements IXPressEntryAPI, IXPressEntryAPICallbacks, IXPressEntryEventsCallbacks, IRalvariaRFIDCallbacks, IDisposable
-
-
-End Class
